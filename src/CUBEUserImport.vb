@@ -574,4 +574,54 @@ Partial Public Class CUBEUserImport
 
     End Function
 
+    ''' <summary>
+    ''' Creates the user of a ported CSV row. The row's own number goes into the number bank that Type
+    ''' names, so that createUser allocates it to the user.
+    ''' </summary>
+    Private Function AddGeographicUserByImport(ByVal Reference As String, ByVal Name As String, ByVal Surname As String, ByVal Phone As String, ByVal Email As String, ByVal Fax As String, ByVal Administrator As Boolean, _
+                                     ByVal Inbound As Boolean, ByVal Outbound As Boolean, ByVal Password As String, ByVal Username As String, ByVal CompanyID As Integer, ByVal SendLoginDetails As Boolean, ByVal CreatedBy As String, ByVal NumberBank As String)
+        Dim db As New DBDataContext(Cubecnn)
+
+        Try
+            Dim company As Company = (From q In db.Companies Where q.ID = CompanyID).First
+            Dim bank As String = NumberBank
+            Select Case Val(NumberBank)
+                Case 86, 87
+                    bank = "0" & Val(NumberBank)
+            End Select
+            Dim nb As NumberBank = (From q In db.NumberBanks Where q.Name Like bank).First
+
+            Dim usertb As DataTable = SqlHelper.ExecuteDataset(Cubecnn, CommandType.Text, "select * from aspnet_users where username like @username", New SqlParameter("@username", If(Username, String.Empty))).Tables(0)
+            If usertb.Rows.Count > 0 Then
+                Return "Username already exists"
+            End If
+
+            Dim number As String = If(Fax.StartsWith("0"), Fax.Substring(1), Fax)
+            If Not db.Numbers.Any(Function(q) q.Fax = number) Then
+                db.Numbers.InsertOnSubmit(New Number With {.NumberBankID = nb.ID, .Fax = number})
+                db.SubmitChanges()
+            End If
+
+            Dim user As New Users With {.Reference = Reference, .FirstName = Name, .Surname = Surname, .Username = Username, .Phone = Phone, .Email = Email, .Fax = Fax,
+                                        .Password = Password, .SendLoginDetails = SendLoginDetails, .CompanyTypeID = 1, .Company = company, .NumberBank = nb.ID.ToString, .FormatID = 1,
+                                        .CreatedBy = CreatedBy, .UpdatedBy = CreatedBy, .DateUpdated = Now, .DateCreated = Now, .IsActive = True}
+
+            Dim roles As New List(Of String)
+            If Inbound Then roles.Add("Inbound")
+            If Outbound Then roles.AddRange({"Outbound", "ApprovedOutbound"})
+            If Administrator Then roles.Add("Administrators")
+            roles.Add(company.ID.ToString)
+
+            If (New Users).createUser(user, roles.ToArray, 12, "") Then
+                Return (From q In db.GetFaxByRefAndEmail(Reference, Email)).First.Fax
+            Else
+                Return "Failed to create user"
+            End If
+
+        Catch ex As Exception
+            Return ex.Message.ToString()
+        End Try
+
+    End Function
+
 End Class

@@ -1116,3 +1116,104 @@ Public Class GetAllUsersByCompanyAndUsernameOneLevelResult
         End Set
     End Property
 End Class
+
+''' <summary>
+''' One row of GetFaxByRefAndEmail: the fax number of the user with that reference and e-mail.
+''' </summary>
+Public Class GetFaxByRefAndEmailResult
+    Private _Fax As String
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_Fax", DbType:="NVarChar(100)")>
+    Public Property Fax() As String
+        Get
+            Return Me._Fax
+        End Get
+        Set(ByVal value As String)
+            If (String.Equals(Me._Fax, value) = False) Then
+                Me._Fax = value
+            End If
+        End Set
+    End Property
+End Class
+
+''' <summary>
+''' The result rows below are mapped for DBDataContext's procedures; this service calls none of them.
+''' </summary>
+Public Class GetMinutesAndCommissionByCompanyAndProductResult
+End Class
+
+Public Class GetAllInactiveUsersByCompanyResult
+End Class
+
+Public Class GetAllUsersByCompanyAndUsernameResult
+End Class
+
+Public Class GetAllUsersByCompanyResult
+End Class
+
+Public Class GetAllUsersByCompanyAndEmailResult
+End Class
+
+Public Class GetAllUsersByCompanyAndFaxResult
+End Class
+
+Public Class GetAllUsersByCompanyAndSurnameResult
+End Class
+
+Public Class GetInactiveUsersByCompanyResult
+End Class
+
+Public Class GetTop10UsersByCompanyResult
+End Class
+
+Public Class GetUsersByCompanyResult
+End Class
+
+Public Class GetAllAgentsByCompanyResult
+End Class
+
+Public Class GetFaxesByAllCompanyResult
+End Class
+
+Public Class GetFaxesByCompanyResult
+End Class
+
+Public Class GetMinutesAndCommissionByThisCompanyAndProductResult
+End Class
+
+Public Class GetAllCompaniesByCompanyResult
+End Class
+
+Public Class GetAllErrorLogByCompanyResult
+End Class
+
+Public Class GetErrorLogByCompanyResult
+End Class
+
+Public Class GetAllItemizedBillByCompanyResult
+End Class
+
+Public Class GetItemizedBillResult
+End Class
+
+Public Class GetAllUsersAndCompanyByCompanyAndGroupCodeResult
+End Class
+
+Public Class GetAllCompaniesByCompanyUplineResult
+End Class
+
+Public Class GetStratusCompanyRateSheetResult
+End Class
+
+Public Class GetInactiveUserManagementReportByCompanyResult
+End Class
+
+Public Class SelectLevelOneAgentsOfCubeResult
+End Class
+
+Public Class GetBrandedEmailSettingsByCompanyResult
+End Class

@@ -945,3 +945,130 @@ Public Class AuditTrail
     End Property
 
 End Class
+
+''' <summary>
+''' The tables below are mapped for DBDataContext's properties; this service reads none of their columns.
+''' </summary>
+<Table(Name:="dbo.CommissionType")> _
+Public Class CommissionType
+End Class
+
+<Table(Name:="dbo.CompanyType")> _
+Public Class CompanyType
+End Class
+
+<Table(Name:="dbo.Direction")> _
+Public Class Direction
+End Class
+
+<Table(Name:="dbo.Level")> _
+Public Class Level
+End Class
+
+<Table(Name:="dbo.ProductLevel")> _
+Public Class ProductLevel
+End Class
+
+<Table(Name:="dbo.vProductLevel")> _
+Public Class vProductLevel
+End Class
+
+<Table(Name:="dbo.CompanyFax")> _
+Public Class CompanyFax
+End Class
+
+<Table(Name:="dbo.International")> _
+Public Class International
+End Class
+
+<Table(Name:="dbo.ProductStartsWith")> _
+Public Class ProductStartsWith
+End Class
+
+<Table(Name:="dbo.companyadmin")> _
+Public Class companyadmin
+End Class
+
+<Table(Name:="dbo.activeuser")> _
+Public Class activeuser
+End Class
+
+<Table(Name:="dbo.UserGrid")> _
+Public Class UserGrid
+End Class
+
+<Table(Name:="dbo.MergeField")> _
+Public Class MergeField
+End Class
+
+<Table(Name:="dbo.bfuser")> _
+Public Class bfuser
+End Class
+
+<Table(Name:="dbo.admin")> _
+Public Class admin
+End Class
+
+<Table(Name:="dbo.companyagency")> _
+Public Class companyagency
+End Class
+
+<Table(Name:="dbo.Status")> _
+Public Class Status
+End Class
+
+<Table(Name:="dbo.FaxCommission")> _
+Public Class FaxCommission
+End Class
+
+<Table(Name:="dbo.companyagency2")> _
+Public Class companyagency2
+End Class
+
+<Table(Name:="dbo.FaxFolder")> _
+Public Class FaxFolder
+End Class
+
+<Table(Name:="dbo.FaxInFolder")> _
+Public Class FaxInFolder
+End Class
+
+<Table(Name:="dbo.MinimumBilling")> _
+Public Class MinimumBilling
+End Class
+
+<Table(Name:="dbo.SalesPersonGroupCode")> _
+Public Class SalesPersonGroupCode
+End Class
+
+<Table(Name:="dbo.SalesPerson")> _
+Public Class SalesPerson
+End Class
+
+<Table(Name:="dbo.RecurrenceDefination")> _
+Public Class RecurrenceDefination
+End Class
+
+<Table(Name:="dbo.ReportParameter")> _
+Public Class ReportParameter
+End Class
+
+<Table(Name:="dbo.CompanyProductStat")> _
+Public Class CompanyProductStat
+End Class
+
+<Table(Name:="dbo.PeriodType")> _
+Public Class PeriodType
+End Class
+
+<Table(Name:="dbo.Fax")> _
+Public Class Fax
+End Class
+
+<Table(Name:="dbo.Batch")> _
+Public Class Batch
+End Class
+
+<Table(Name:="dbo.BatchFax")> _
+Public Class BatchFax
+End Class

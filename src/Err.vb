@@ -8,7 +8,7 @@ Public Class Err
 
             System.Diagnostics.EventLog.WriteEntry("CubeUserImport", Message.ToString, EventLogEntryType.Error)
 
-            Dim error1 As New CubeUserImport.Error
+            Dim error1 As New Global.CUBEUserImport.Error
 
             error1.Details = Details
             error1.Message = Message

@@ -458,6 +458,7 @@ Partial Public Class Users
                 sno.Confirmed = True
                 sno.UserID = mu.ProviderUserKey
                 db.ProvisionsWorkFlows.InsertOnSubmit(sno)
+                db.SubmitChanges()
 
 
                 If ud.Company.RequestConfirmation Then
@@ -471,7 +472,7 @@ Partial Public Class Users
                     If roles.Contains("Outbound") And Not roles.Contains("ApprovedOutbound") Then
                         em.buildEmail(mu.ProviderUserKey, "product_request_email", Nothing, False)
                     ElseIf roles.Contains("ApprovedOutbound") Then
-                        em.buildEmail(mu.ProviderUserKey, "product activation email", Nothing, False)
+                        em.buildEmail(mu.ProviderUserKey, "product_activation_email", Nothing, False)
                     End If
                 Catch
 
@@ -814,6 +815,29 @@ Partial Public Class Users
         Catch ex As Exception
             Return FaxNo
         End Try
+    End Function
+    ''' <summary>
+    ''' Allocates a free number to the user and returns it, Nothing when none is free. The given fax is
+    ''' taken when it is free in the bank; a NumberBankID of -1 means any bank.
+    ''' </summary>
+    Public Function getFaxNumberFromNumberbank(ByVal UserKey As Object, ByVal CompanyID As Long, ByVal CreatedBy As String, ByVal NumberBankID As Integer, ByVal Fax As String) As Number
+        Dim free = From n In db.Numbers Where n.UserID Is Nothing
+        If NumberBankID <> -1 Then
+            free = free.Where(Function(n) n.NumberBankID = NumberBankID)
+        End If
+        If Fax <> "" Then
+            Dim number As String = If(Fax.StartsWith("0"), Fax.Substring(1), Fax)
+            free = free.Where(Function(n) n.Fax = number)
+        End If
+        Dim na As Number = free.OrderBy(Function(n) n.Fax).FirstOrDefault
+        If na IsNot Nothing Then
+            na.UserID = CType(UserKey, Guid)
+            na.CompanyID = CompanyID
+            na.DateAllocated = Now
+            na.AllocatedBy = CreatedBy
+            db.SubmitChanges()
+        End If
+        Return na
     End Function
     Public Function FaxServer(ByVal ServerID As Integer) As RFCOMAPILib.FaxServer
         Dim fs As RFCOMAPILib.FaxServer = New RFCOMAPILib.FaxServerClass

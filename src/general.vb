@@ -31,6 +31,7 @@ Module general
             Return False
         End If
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Public Function ToDataTable(Of T)(ByVal collection As IEnumerable(Of T)) As DataTable
         Dim dt As New DataTable()
         Dim t__1 As Type = GetType(T)

@@ -1,0 +1,99 @@
+Imports System.Web.Security
+
+''' <summary>
+''' Each import path of CheckForImports, from a pending UserImports row to its results.
+''' </summary>
+Public Class ImportTests
+
+    Private Shared Function Run(ByVal importID As Integer) As DataRow
+        Dim service As New CUBEUserImport
+        service.CheckForImports()
+        Return Query(CubeCnn, "select DateActioned, SuccessfulRecords from UserImports where ID = @p0", importID).Rows(0)
+    End Function
+
+    Private Shared Function UserByReference(ByVal reference As String) As DataRow
+        Return Query(CubeCnn, "select * from UserData where Reference = @p0", reference).Rows(0)
+    End Function
+
+    <Fact>
+    Public Sub InboundAndOutboundUserIsCreatedWithNumberRolesRightFaxAndEmails()
+        Dim reference = Unique("io")
+        Dim import = Run(AddImport(2, False, UserRow(reference)))
+
+        Assert.False(IsDBNull(import("DateActioned")))
+        Assert.Equal(1, CInt(import("SuccessfulRecords")))
+        Dim user = UserByReference(reference)
+        Dim fax = CStr(user("Fax"))
+        Dim userid = CType(user("Userid"), Guid)
+        Assert.StartsWith("086", fax)
+        Assert.Equal(fax, CStr(user("Username")))
+        Assert.Equal(userid, CType(Query(CubeCnn, "select UserID from Numbers where Fax = @p0", fax.Substring(1)).Rows(0)(0), Guid))
+        Assert.Equal(reference & "@example.com", Membership.GetUser(fax).Email)
+        For Each role In {"Inbound", "Outbound", "ApprovedOutbound", "2"}
+            Assert.True(Roles.IsUserInRole(fax, role), role)
+        Next
+        Dim rf = Query(RightfaxCnn, "select * from users where userid = @p0", fax).Rows(0)
+        Assert.Equal("ACME", CStr(rf("groupid")))
+        Assert.Equal(New Users().GetTelkomNumber(CLng(fax), CStr(user("NumberBank"))), CStr(rf("userdidnumber")))
+        Assert.Equal(1, Query(CubeCnn, "select * from ProvisionsWorkflow where UserID = @p0 and RightFax = 1 and Confirmed = 1", userid).Rows.Count)
+        Dim subjects = Query(CubeCnn, "select Subject from ScheduledEmails where Receipients like @p0", reference & "@example.com%").AsEnumerable.Select(Function(r) CStr(r(0))).ToList
+        Assert.Contains("Fax to Email Account Information", subjects)
+        Assert.Contains("Outbound Activation", subjects)
+        Dim log = Query(CubeCnn, "select Receipients, BodyText from ScheduledEmails where Subject = 'User Import Actioned' and BodyText like @p0", "%Name" & reference & "%").Rows(0)
+        Assert.Equal("uploader@cube.example", CStr(log("Receipients")))
+        Assert.Matches("Name" & reference & " Surname\t\t:" & fax, CStr(log("BodyText")))
+    End Sub
+
+    <Fact>
+    Public Sub SendInvitationRowWritesTheInvitationAndItsEmail()
+        Dim reference = Unique("inv")
+        Run(AddImport(2, False, UserRow(reference, sendInvitation:=True)))
+
+        Dim invite = Query(CubeCnn, "select * from Invitation where email = @p0", reference & "@example.com").Rows(0)
+        Assert.Equal(2L, CLng(invite("companyid")))
+        Dim mail = Query(CubeCnn, "select BodyText from ScheduledEmails where Subject = 'Fax to Email Invitation' and Receipients = @p0", reference & "@example.com").Rows(0)
+        Assert.Contains("http://portal.cube.example/AcceptInvite.aspx?User=", CStr(mail(0)))
+        Assert.Contains("Invitation sent", ImportLog("Name" & reference))
+    End Sub
+
+    <Fact>
+    Public Sub AdUserRowCreatesAnNtAuthenticatedRightFaxUser()
+        Dim reference = Unique("ad")
+        Dim import = Run(AddImport(2, False, UserRow(reference, adUser:="true")))
+
+        Assert.Equal(1, CInt(import("SuccessfulRecords")))
+        Dim user = UserByReference(reference)
+        Assert.Equal(reference, CStr(user("Username")))
+        Dim rf = Query(RightfaxCnn, "select * from users where userid = @p0", reference).Rows(0)
+        Assert.True(CBool(rf("ntauthrequired")))
+        Assert.Equal(New Users().GetTelkomNumber(CLng(user("Fax")), CStr(user("NumberBank"))), CStr(rf("userdidnumber")))
+    End Sub
+
+    <Fact>
+    Public Sub PortedCsvRowGetsItsOwnNumber()
+        Dim reference = Unique("port")
+        Dim ported = "021" & New Random().Next(1000000, 9999999)
+        Dim import = Run(AddImport(2, True, UserRow(reference, fax:=ported, type:="Geographic")))
+
+        Assert.Equal(1, CInt(import("SuccessfulRecords")))
+        Dim user = UserByReference(reference)
+        Assert.Equal(ported, CStr(user("Fax")))
+        Assert.Equal("uploader", CStr(user("CreatedBy")))
+        Assert.Contains(":" & ported, ImportLog("Name" & reference))
+    End Sub
+
+    <Fact>
+    Public Sub ExistingUsernameAndMissingCompanyAreLoggedNotCreated()
+        Dim first = Unique("dup")
+        Run(AddImport(2, False, UserRow(first, inbound:=False)))
+        Dim second = Unique("dup")
+        Dim import = Run(AddImport(2, False, UserRow(second, inbound:=False, username:=first)))
+        Assert.Equal(0, CInt(import("SuccessfulRecords")))
+        Assert.Contains("Name" & second & " Surname" & vbTab & vbTab & ":Username already exists", ImportLog("Name" & second))
+
+        Dim orphan = Unique("nocompany")
+        import = Run(AddImport(999, False, UserRow(orphan)))
+        Assert.Equal(0, CInt(import("SuccessfulRecords")))
+        Assert.Equal(0, Query(CubeCnn, "select * from UserData where Reference = @p0", orphan).Rows.Count)
+    End Sub
+End Class
