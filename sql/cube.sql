@@ -65,7 +65,7 @@ create table userdata (
     username varchar(256), firstname varchar(500), surname varchar(500), phone varchar(100), fax varchar(100),
     faxforward varchar(500), notificationemail varchar(500), notify boolean, reference varchar(200),
     companyid bigint not null references company (id), companytypeid integer not null, formatid integer not null,
-    numberbank integer, promotions boolean not null, sendlogindetails boolean not null, suspended boolean,
+    numberbank varchar(50), promotions boolean not null, sendlogindetails boolean not null, suspended boolean,
     deleted boolean not null, credit_balance double precision, credit_limit double precision, credit_level integer,
     outboundcreateddate timestamp, createdby varchar(150), updatedby varchar(150), dateupdated timestamp
 );

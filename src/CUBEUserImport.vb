@@ -104,7 +104,7 @@ Partial Public Class CUBEUserImport
 
     End Sub
 
-    Protected Sub tCheck_Tick()
+    Protected Sub tCheck_Tick(ByVal state As Object)
         Try
             tCheck.Dispose()
 
@@ -250,7 +250,7 @@ Partial Public Class CUBEUserImport
 
                     End Try
 
-                    ui = (From q In db.UserImports Where q.ID = row("id")).FirstOrDefault
+                    ui = (From q In db.UserImports Where q.ID = CInt(row("id"))).FirstOrDefault
 
                     ui.DateActioned = Now
                     ui.SuccessfulRecords = Success

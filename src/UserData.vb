@@ -34,7 +34,7 @@ Public Class UserData
     
     Private _FormatID As Integer
     
-    Private _NumberBank As System.Nullable(Of Integer)
+    Private _NumberBank As String
     
     Private _Promotions As Boolean
     
@@ -260,13 +260,13 @@ Public Class UserData
         End Set
     End Property
 
-    <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_NumberBank", DbType:="Int")>  _
-    Public Property NumberBank() As System.Nullable(Of Integer)
+    <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_NumberBank", DbType:="NVarChar(50)")>  _
+    Public Property NumberBank() As String
         Get
             Return Me._NumberBank
         End Get
         Set
-            If (Me._NumberBank.Equals(value) = false) Then
+            If (String.Equals(Me._NumberBank, value) = false) Then
                 Me.SendPropertyChanging
                 Me._NumberBank = value
                 Me.SendPropertyChanged("NumberBank")

@@ -65,7 +65,7 @@ Public Class ImportTests
         Dim user = UserByReference(reference)
         Assert.Equal(reference, CStr(user("Username")))
         Dim rf = Query(RightfaxCnn, "select * from users where userid = @p0", reference).Rows(0)
-        Assert.True(CBool(rf("ntauthrequired")))
+        Assert.True(CBool(rf("isntauthenticationrequired")))
         Assert.Equal(New Users().GetTelkomNumber(CLng(user("Fax")), CStr(user("NumberBank"))), CStr(rf("userdidnumber")))
     End Sub
 
