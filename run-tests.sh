@@ -3,9 +3,9 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 stubs/SqlServer/start.sh
-dotnet build tests/CUBEUserImport.Tests -c Release -v q -nologo
+dotnet build tests/CUBEUserImport.Tests -c Release -v q -nologo -clp:ErrorsOnly
 export MONO_EVENTLOG_TYPE="local:$PWD/tests/eventlog" MONO_IOMAP=all
-mkdir -p tests/eventlog
+rm -rf tests/eventlog && mkdir -p tests/eventlog
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 set +e
 mono "$runner" tests/CUBEUserImport.Tests/bin/Release/net48/CUBEUserImport.Tests.dll -noshadow | tee tests/last-run.log

@@ -9,8 +9,9 @@ if [ "${1:-}" = stop ]; then
     exit 0
 fi
 stubs/SqlServer/start.sh
-dotnet build src -c Release -v q -nologo
+dotnet build src -c Release -v q -nologo -clp:ErrorsOnly
 mkdir -p eventlog
 export MONO_EVENTLOG_TYPE="local:$PWD/eventlog" MONO_IOMAP=all
 mono-service -l:"$lock" -d:"$PWD/src/bin/Release/net48" -m:CUBEUserImport "$PWD/src/bin/Release/net48/CUBEUserImport.exe"
+sleep 2
 echo "service started (pid $(cat "$lock")); event log under $PWD/eventlog"

@@ -96,4 +96,18 @@ Public Class ImportTests
         Assert.Equal(0, CInt(import("SuccessfulRecords")))
         Assert.Equal(0, Query(CubeCnn, "select * from UserData where Reference = @p0", orphan).Rows.Count)
     End Sub
+
+    <Fact>
+    Public Sub StartedServiceLogsStartedAndActionsPendingImports()
+        Dim importID = AddImport(2, False, UserRow(Unique("start"), inbound:=False))
+        Dim service As New CUBEUserImport
+        Dim lifecycle = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(CUBEUserImport).GetMethod("OnStart", lifecycle).Invoke(service, {New String() {}})
+        Threading.Thread.Sleep(2000)
+        GetType(CUBEUserImport).GetMethod("OnStop", lifecycle).Invoke(service, Nothing)
+
+        Assert.False(IsDBNull(Query(CubeCnn, "select DateActioned from UserImports where ID = @p0", importID).Rows(0)(0)))
+        Dim eventLog = Environment.GetEnvironmentVariable("MONO_EVENTLOG_TYPE").Substring("local:".Length)
+        Assert.Contains(IO.Directory.GetFiles(eventLog, "*.log", IO.SearchOption.AllDirectories), Function(f) IO.File.ReadAllText(f).Contains("  started"))
+    End Sub
 End Class
