@@ -320,7 +320,7 @@ Friend Class Session
     End Sub
 
     ''' <summary>Calls a procedure, that is a PostgreSQL function, as SELECT * FROM name(args), per
-    ''' notes/conventions.md: positional arguments first, then named ones that the function has;
+    ''' the README (stand-ins): positional arguments first, then named ones that the function has;
     ''' a set-returning function gives rows, an integer is the return status, OUT arguments come back
     ''' by name (returnvalue being the status).</summary>
     Private Function CallProcedure(procName As String, args As List(Of ProcArg), w As TdsWriter, doneToken As Byte) As (Status As Integer, Outs As Dictionary(Of String, Object))

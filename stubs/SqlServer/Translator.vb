@@ -1,5 +1,5 @@
 ' A SQL Server stand-in for this service's tests and runs: turns the T-SQL that this service,
-' LINQ to SQL and Mono's SqlClient send into PostgreSQL, per notes/conventions.md. Only what they
+' LINQ to SQL and Mono's SqlClient send into PostgreSQL, per the README (stand-ins). Only what they
 ' send is translated: [names], dbo., Db..table, TOP, SCOPE_IDENTITY(), CONVERT, GETDATE(), ISNULL,
 ' LIKE, COUNT, statements separated by new lines, and EXEC of procedures.
 Imports System.Text
