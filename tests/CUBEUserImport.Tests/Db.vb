@@ -60,4 +60,17 @@ Module Db
         Dim dt = Query(CubeCnn, "select BodyText from ScheduledEmails where Subject = 'User Import Actioned' and BodyText like @p0", "%" & marker & "%")
         Return If(dt.Rows.Count = 0, "", CStr(dt.Rows(0)(0)))
     End Function
+
+    ''' <summary>A membership user with password Pass1234 and its saved UserData row.</summary>
+    Public Function SavedUser(ByVal companyID As Long, ByVal fax As String) As UserData
+        ConSettings.GetConnectionValues()
+        Dim name = Unique("u")
+        Dim key = CType(Web.Security.Membership.CreateUser(name, "Pass1234", name & "@example.com").ProviderUserKey, Guid)
+        Dim ud As New UserData With {.Userid = key, .Username = name, .Firstname = "Rita", .Surname = "Fax", .Fax = fax, .NumberBank = "1",
+                                     .CompanyID = companyID, .CompanyTypeID = 1, .FormatID = 1, .NotificationEmail = name & "@example.com", .DateUpdated = Now}
+        Dim db As New DBDataContext(CubeCnn)
+        db.UserDatas.InsertOnSubmit(ud)
+        db.SubmitChanges()
+        Return ud
+    End Function
 End Module

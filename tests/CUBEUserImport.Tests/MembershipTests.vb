@@ -7,18 +7,14 @@ Public Class MembershipTests
 
     <Fact>
     Public Sub UsersReadsRolesAndDeletesAMembershipUser()
-        ConSettings.GetConnectionValues()
-        Dim name = Unique("m")
-        Dim email = name & "@example.com"
-        Dim key = CType(Membership.CreateUser(name, "Pass1234", email).ProviderUserKey, Guid)
-        Dim db As New DBDataContext(CubeCnn)
-        db.UserDatas.InsertOnSubmit(New UserData With {.Userid = key, .Username = name, .Firstname = "Mary", .Surname = "Member", .CompanyID = 2,
-                                                       .CompanyTypeID = 1, .FormatID = 1, .NotificationEmail = email, .DateUpdated = Now})
-        db.SubmitChanges()
+        Dim saved = SavedUser(2, "")
+        Dim name = saved.Username
+        Dim email = saved.NotificationEmail
+        Dim key = saved.Userid
 
         Dim user As New Users(name)
         Assert.Equal("Pass1234", user.Password)
-        Assert.Equal("Mary", user.FirstName)
+        Assert.Equal("Rita", user.FirstName)
         Assert.Equal("Acme", user.Company.Name)
         user.AddToRole("ApprovedOutbound")
         user.AddToRole("Administrators")

@@ -1,21 +1,7 @@
-Imports System.Web.Security
-
 ''' <summary>
 ''' Users.createRFUser against the RightFax replacement, whose users are rows of the RightFax database.
 ''' </summary>
 Public Class RightFaxTests
-
-    Private Shared Function SavedUser(ByVal companyID As Long, ByVal fax As String) As UserData
-        ConSettings.GetConnectionValues()
-        Dim name = Unique("rf")
-        Dim key = CType(Membership.CreateUser(name, "Pass1234", name & "@example.com").ProviderUserKey, Guid)
-        Dim ud As New UserData With {.Userid = key, .Username = name, .Firstname = "Rita", .Surname = "Fax", .Fax = fax, .NumberBank = "1",
-                                     .CompanyID = companyID, .CompanyTypeID = 1, .FormatID = 1, .NotificationEmail = name & "@example.com", .DateUpdated = Now}
-        Dim db As New DBDataContext(CubeCnn)
-        db.UserDatas.InsertOnSubmit(ud)
-        db.SubmitChanges()
-        Return ud
-    End Function
 
     <Fact>
     Public Sub CreateRFUserSavesTheUserOnceWithItsDidGroupAndFormat()
