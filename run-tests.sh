@@ -2,7 +2,7 @@
 # Builds the service and its tests, starts PostgreSQL and the SQL Server stand-in, and runs the tests under Mono.
 set -euo pipefail
 cd "$(dirname "$0")"
-stubs/SqlServer/start.sh
+stubs/SqlServer/start.sh fresh
 dotnet build tests/CUBEUserImport.Tests -c Release -v q -nologo -clp:ErrorsOnly
 export MONO_EVENTLOG_TYPE="local:$PWD/tests/eventlog" MONO_IOMAP=all
 rm -rf tests/eventlog && mkdir -p tests/eventlog

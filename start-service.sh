@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Starts PostgreSQL with the schema and the SQL Server stand-in, builds the service and runs it under
 # mono-service. The event log is written as files under eventlog/; `./start-service.sh stop` stops it.
+# The data found is kept; `./start-service.sh fresh` loads sql/ anew first.
 set -euo pipefail
 cd "$(dirname "$0")"
 lock="$PWD/service.lock"
@@ -8,7 +9,7 @@ if [ "${1:-}" = stop ]; then
     kill "$(cat "$lock")" && echo "service stopped"
     exit 0
 fi
-stubs/SqlServer/start.sh
+stubs/SqlServer/start.sh "$@"
 dotnet build src -c Release -v q -nologo -clp:ErrorsOnly
 mkdir -p eventlog
 export MONO_EVENTLOG_TYPE="local:$PWD/eventlog" MONO_IOMAP=all

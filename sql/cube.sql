@@ -139,7 +139,7 @@ $$;
 create function getfaxbyrefandemail(reference varchar, email varchar)
 returns table ("Fax" varchar)
 language sql stable as $$
-    select u.fax from userdata u
+    select coalesce(u.fax, '') from userdata u
     where u.reference = $1 and u.notificationemail = $2 and not u.deleted
     order by u.dateupdated desc
 $$;

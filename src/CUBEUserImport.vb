@@ -134,9 +134,9 @@ Partial Public Class CUBEUserImport
             If dt.Rows.Count > 0 Then
 
                 Dim row As DataRow
-                Dim Success As Integer = 0
 
                 For Each row In dt.Rows
+                    Dim Success As Integer = 0
 
                     Dim xstring As String = row("UsersXMLString")
                     Dim Port As Boolean

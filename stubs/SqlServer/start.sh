@@ -1,7 +1,8 @@
 #!/usr/bin/env bash
 # Starts the SQL Server stand-in for this service's tests and runs: PostgreSQL (Debian's cluster,
 # started with pg_ctlcluster; run as root), the login role and database "cube", the schemas "cube"
-# and "rightfax" made anew from sql/*.sql, then the TDS stand-in on 127.0.0.1:1433 in the background.
+# and "rightfax" loaded from sql/*.sql where they are not there yet (made anew with the argument
+# "fresh"), then the TDS stand-in on 127.0.0.1:1433 in the background.
 # Idempotent: a stand-in this script started before is stopped first.
 # Settings (environment): SQLSERVER_STANDIN_PORT (1433), SQLSERVER_STANDIN_RUN (folder for the log and
 # pid file, /tmp/sqlserver-standin), SQLSERVER_STANDIN_DB (the PostgreSQL database, cube), SQL_DIR (the
@@ -47,11 +48,13 @@ load() { # load FILE SEARCH_PATH (none: the file sets its own)
     echo "start.sh: loading $1"
     PGOPTIONS="-c client_min_messages=warning${2:+ -c search_path=$2}" psql -X -q -v ON_ERROR_STOP=1 -o /dev/null -f "$1" </dev/null
 }
-PGOPTIONS="-c client_min_messages=warning" psql -X -q -v ON_ERROR_STOP=1 -c 'DROP SCHEMA IF EXISTS cube CASCADE; DROP SCHEMA IF EXISTS rightfax CASCADE; CREATE SCHEMA cube; CREATE SCHEMA rightfax;' </dev/null
-load "$sql_dir/cube.sql" cube
-load "$sql_dir/aspnet.sql" cube
-load "$sql_dir/rightfax.sql" rightfax
-load "$sql_dir/seed.sql" ""
+if [ "${1:-}" = fresh ] || [ "$(psql -X -qtA -c "SELECT count(*) FROM pg_namespace WHERE nspname IN ('cube', 'rightfax')" </dev/null)" != 2 ]; then
+    PGOPTIONS="-c client_min_messages=warning" psql -X -q -v ON_ERROR_STOP=1 -c 'DROP SCHEMA IF EXISTS cube CASCADE; DROP SCHEMA IF EXISTS rightfax CASCADE; CREATE SCHEMA cube; CREATE SCHEMA rightfax;' </dev/null
+    load "$sql_dir/cube.sql" cube
+    load "$sql_dir/aspnet.sql" cube
+    load "$sql_dir/rightfax.sql" rightfax
+    load "$sql_dir/seed.sql" ""
+fi
 
 # The stand-in: built when a source is newer than the build, then started in the background.
 dll=$here/bin/Release/net10.0/SqlServerStandIn.dll

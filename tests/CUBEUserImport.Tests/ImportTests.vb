@@ -18,7 +18,14 @@ Public Class ImportTests
     <Fact>
     Public Sub InboundAndOutboundUserIsCreatedWithNumberRolesRightFaxAndEmails()
         Dim reference = Unique("io")
-        Dim import = Run(AddImport(2, False, UserRow(reference)))
+        Dim importID = AddImport(2, False, UserRow(reference))
+        Dim outboundOnly = Unique("out")
+        Dim secondID = AddImport(2, False, UserRow(outboundOnly, inbound:=False))
+        Dim import = Run(importID)
+
+        ' The same check actions the second import: it counts its own row, and a user without a fax is no failure.
+        Assert.Equal(1, CInt(Query(CubeCnn, "select SuccessfulRecords from UserImports where ID = @p0", secondID).Rows(0)(0)))
+        Assert.Contains("Name" & outboundOnly & " Surname" & vbTab & vbTab & ":" & vbTab & vbTab & "<br>", ImportLog("Name" & outboundOnly))
 
         Assert.False(IsDBNull(import("DateActioned")))
         Assert.Equal(1, CInt(import("SuccessfulRecords")))
@@ -100,13 +107,22 @@ Public Class ImportTests
     <Fact>
     Public Sub StartedServiceLogsStartedAndActionsPendingImports()
         Dim importID = AddImport(2, False, UserRow(Unique("start"), inbound:=False))
-        Dim service As New CUBEUserImport
-        Dim lifecycle = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-        GetType(CUBEUserImport).GetMethod("OnStart", lifecycle).Invoke(service, {New String() {}})
-        Threading.Thread.Sleep(2000)
-        GetType(CUBEUserImport).GetMethod("OnStop", lifecycle).Invoke(service, Nothing)
+        ' Started as its users start it: the built service under mono-service, stopped through its lock file.
+        Dim dir = AppDomain.CurrentDomain.BaseDirectory
+        Dim lock = IO.Path.Combine(dir, "service.lock")
+        IO.File.Delete(lock)
+        Process.Start("mono-service", String.Format("-l:""{0}"" -d:""{1}"" -m:CUBEUserImport CUBEUserImport.exe", lock, dir)).WaitForExit()
+        Dim actioned As Object = DBNull.Value
+        For wait = 1 To 120
+            actioned = Query(CubeCnn, "select DateActioned from UserImports where ID = @p0", importID).Rows(0)(0)
+            If Not IsDBNull(actioned) Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Dim pid = CInt(IO.File.ReadAllText(lock).Trim)
+        Process.Start("kill", pid.ToString).WaitForExit()
+        Process.GetProcessById(pid).WaitForExit(10000)
 
-        Assert.False(IsDBNull(Query(CubeCnn, "select DateActioned from UserImports where ID = @p0", importID).Rows(0)(0)))
+        Assert.False(IsDBNull(actioned))
         Dim eventLog = Environment.GetEnvironmentVariable("MONO_EVENTLOG_TYPE").Substring("local:".Length)
         Assert.Contains(IO.Directory.GetFiles(eventLog, "*.log", IO.SearchOption.AllDirectories), Function(f) IO.File.ReadAllText(f).Contains("  started"))
     End Sub
