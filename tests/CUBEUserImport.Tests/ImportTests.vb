@@ -118,9 +118,9 @@ Public Class ImportTests
             If Not IsDBNull(actioned) Then Exit For
             Threading.Thread.Sleep(500)
         Next
-        Dim pid = CInt(IO.File.ReadAllText(lock).Trim)
-        Process.Start("kill", pid.ToString).WaitForExit()
-        Process.GetProcessById(pid).WaitForExit(10000)
+        Dim service = Process.GetProcessById(CInt(IO.File.ReadAllText(lock).Trim))
+        Process.Start("kill", service.Id.ToString).WaitForExit()
+        service.WaitForExit(10000)
 
         Assert.False(IsDBNull(actioned))
         Dim eventLog = Environment.GetEnvironmentVariable("MONO_EVENTLOG_TYPE").Substring("local:".Length)
