@@ -23,6 +23,12 @@ if [ -z "$(pg_lsclusters -h)" ]; then
 fi
 read -r pg_version pg_cluster pg_port pg_status _ < <(pg_lsclusters -h | head -n 1)
 if [ "$pg_status" != "online" ]; then
+    # A machine started from a snapshot may keep the socket lock of a server that no longer runs, naming
+    # a pid that another process now holds; PostgreSQL then refuses to start. Nothing answers: it is stale.
+    sock=/var/run/postgresql/.s.PGSQL.$pg_port
+    if [ -e "$sock.lock" ] && { pg_isready -q -h /var/run/postgresql -p "$pg_port"; [ $? = 2 ]; }; then
+        rm -f "$sock" "$sock.lock"
+    fi
     pg_ctlcluster "$pg_version" "$pg_cluster" start
 fi
 as_postgres() { runuser -u postgres -- psql -p "$pg_port" -v ON_ERROR_STOP=1 -qtA "$@"; }
