@@ -26,11 +26,11 @@ if [ "$pg_status" != "online" ]; then
     # A machine started from a snapshot may keep the socket lock of a server that no longer runs, naming
     # a pid that another process now holds; PostgreSQL then refuses to start. Nothing answers: it is stale.
     # A server that does answer there is used as it is.
-    sock=/var/run/postgresql/.s.PGSQL.$pg_port
-    if [ -e "$sock.lock" ] && { pg_isready -q -h /var/run/postgresql -p "$pg_port"; [ $? = 2 ]; }; then
-        rm -f "$sock" "$sock.lock"
+    ready=0; pg_isready -q -h /var/run/postgresql -p "$pg_port" || ready=$?
+    if [ "$ready" = 2 ]; then
+        rm -f "/var/run/postgresql/.s.PGSQL.$pg_port" "/var/run/postgresql/.s.PGSQL.$pg_port.lock"
     fi
-    pg_isready -q -h /var/run/postgresql -p "$pg_port" || pg_ctlcluster "$pg_version" "$pg_cluster" start
+    [ "$ready" = 0 ] || pg_ctlcluster "$pg_version" "$pg_cluster" start
 fi
 as_postgres() { runuser -u postgres -- psql -p "$pg_port" -v ON_ERROR_STOP=1 -qtA "$@"; }
 for _ in $(seq 1 30); do as_postgres -c 'SELECT 1' >/dev/null 2>&1 && break; sleep 1; done
