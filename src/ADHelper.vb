@@ -129,6 +129,7 @@ Public Class ADHelper
                 Return True
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Function
 
@@ -144,6 +145,8 @@ Public Class ADHelper
 
         If Not results Is Nothing Then
             Dim userEntry As New DirectoryEntry(results.Path)
+            userEntry.Username = adusername
+            userEntry.Password = adpassword
             ' The existing flags are kept and only 0x2 (disabled) is added, so repeating the call
             ' changes nothing. For example, 512 becomes 514.
             Dim userFlags As Integer = userEntry.Properties("userAccountControl").Value 'Disable account 
@@ -183,7 +186,7 @@ Public Class ADHelper
 
 
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
             End If
@@ -437,7 +440,7 @@ Public Class ADHelper
         Catch
             Throw
         Finally
-            fx.CloseServer()
+            If fx IsNot Nothing Then fx.CloseServer()
         End Try
     End Sub
 
@@ -484,6 +487,7 @@ Public Class ADHelper
 
             End If
         Next
+        de.Close()
         Return output
     End Function
 
@@ -513,6 +517,7 @@ Public Class ADHelper
                     Dim pSid = System.Runtime.InteropServices.Marshal.AllocHGlobal(b_sid.Length())
                     System.Runtime.InteropServices.Marshal.Copy(b_sid, 0, pSid, b_sid.Length())
                     Dim rc As Int32 = ConvertSidToStringSid(pSid, s_sid)
+                    System.Runtime.InteropServices.Marshal.FreeHGlobal(pSid)
 
                     userEntry.Close()
                     Dim temp As String = ""
@@ -523,6 +528,8 @@ Public Class ADHelper
 
             End If
         Next
+        results.Dispose()
+        de.Close()
 
         ' The result is an empty string when no account is found or the conversion fails.
         Return s_sid.Trim()
@@ -555,7 +562,7 @@ Public Class ADHelper
                     Dim temp As String = ""
 
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
             End If

@@ -141,7 +141,7 @@ Public Class Branded_Email_Setting
             If (String.Equals(Me._Alias, value) = False) Then
 				Me.SendPropertyChanging
 				Me._Alias = value
-				Me.SendPropertyChanged("[Alias]")
+				Me.SendPropertyChanged("Alias")
 			End If
 		End Set
 	End Property

@@ -122,14 +122,13 @@ Partial Public Class CUBEUserImport
 
     Public Function CheckForImports()
 
+        Try
         ConSettings.GetConnectionValues()
         Dim db As New DBDataContext(My.Settings.CubeCnn)
 
         Dim dt As New DataTable
 
         dt = (From q In db.UserImports Where q.DateActioned Is Nothing).ToDataTable()
-
-        Try
 
             If dt.Rows.Count > 0 Then
 
@@ -153,9 +152,9 @@ Partial Public Class CUBEUserImport
                     Dim xmlsettings As New XmlReaderSettings
                     xmlsettings.DtdProcessing = DtdProcessing.Prohibit
                     xmlsettings.XmlResolver = Nothing
-                    ds.ReadXml(System.Xml.XmlReader.Create(xmlreader, xmlsettings))
 
                     Try
+                        ds.ReadXml(System.Xml.XmlReader.Create(xmlreader, xmlsettings))
 
                         If ds.Tables.Count > 0 Then
                             If ds.Tables(0).Rows.Count > 0 Then
@@ -166,6 +165,7 @@ Partial Public Class CUBEUserImport
 
                                     For Each urow In ds.Tables(0).Rows
                                         Dim msg = String.Empty
+                                        userid = String.Empty
                                         Try
                                             userid = AddGeographicUserByImport(urow("Reference").ToString(), urow("Name").ToString(), urow("Surname").ToString(), urow("Phone").ToString(), urow("Email").ToString(), _
                                                                                urow("Fax"), urow("Administrator"), urow("Inbound"), urow("Outbound"), urow("Password").ToString(), urow("Username").ToString(), row("CompanyID"), urow("SendLogin"), row("Username"), urow("Type"))
@@ -200,13 +200,17 @@ Partial Public Class CUBEUserImport
 
                                     For Each urow In ds.Tables(0).Rows
                                         Dim msg = String.Empty
+                                        userid = String.Empty
                                         Try
                                             Try
                                                 If urow("ADUser") Then
                                                     userid = (CreateADUser(urow("Reference").ToString(), urow("Name").ToString(), urow("Surname").ToString(), urow("Phone").ToString(), urow("Email").ToString(),
                                                                            urow("Administrator"), urow("Inbound"), urow("Outbound"), urow("Password").ToString(), urow("Username").ToString(),
                                                                            urow("SendInvitation"), row("CompanyID"), urow("NumberBank").ToString(), urow("SendLogin")))
-
+                                                Else
+                                                    userid = (CreateNormalUser(urow("Reference").ToString(), urow("Name").ToString(), urow("Surname").ToString(), urow("Phone").ToString(), urow("Email").ToString(),
+                                                                           urow("Administrator"), urow("Inbound"), urow("Outbound"), urow("Password").ToString(), urow("Username").ToString(),
+                                                                           urow("SendInvitation"), row("CompanyID"), urow("NumberBank").ToString(), urow("SendLogin")))
                                                 End If
                                             Catch ex As Exception
                                                 userid = (CreateNormalUser(urow("Reference").ToString(), urow("Name").ToString(), urow("Surname").ToString(), urow("Phone").ToString(), urow("Email").ToString(), _

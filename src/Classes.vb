@@ -939,7 +939,7 @@ Public Class AuditTrail
             If (Me._Date.Equals(value) = False) Then
                 Me.SendPropertyChanging()
                 Me._Date = value
-                Me.SendPropertyChanged("[Date]")
+                Me.SendPropertyChanged("Date")
             End If
         End Set
     End Property

@@ -133,7 +133,7 @@ Public Class Company_Discount_Audit
                         = false) Then
                 Me.SendPropertyChanging
                 Me._Date = value
-                Me.SendPropertyChanged("[Date]")
+                Me.SendPropertyChanged("Date")
             End If
         End Set
     End Property

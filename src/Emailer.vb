@@ -105,7 +105,7 @@ Public Class Emailer
                     Dim d As New DBDataContext(My.Settings.CubeCnn)
                     Dim s As New ScheduledEmail
                     With s
-                        .Receipients = u.Email & ", " & GetCompanySettingInfo(u.CompanyID, "product_request_email_address") & ", " & GetCompanySettingInfo(u.CompanyID, "product_request_email_address")
+                        .Receipients = u.Email & ", " & GetCompanySettingInfo(u.CompanyID, "product_request_email_address")
                         .BodyText = body
                         .Subject = "Fax value added services"
                         .Format = "HTML"
@@ -119,7 +119,7 @@ Public Class Emailer
             End Select
 
         Catch ex As Exception
-
+            Dim e As New Err("Failed to build an email", ex.Message, Now, 3, 0, "0")
         End Try
 
     End Function
@@ -245,7 +245,7 @@ Public Class Emailer
             End If
 
         Catch ex As Exception
-
+            Throw
         Finally
         End Try
 
@@ -376,7 +376,7 @@ Public Class Emailer
             End If
 
         Catch ex As Exception
-
+            Throw
         Finally
         End Try
 

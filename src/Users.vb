@@ -42,6 +42,7 @@ Partial Public Class Users
             Roles.AddUserToRole(Me.Username, Role)
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -50,13 +51,14 @@ Partial Public Class Users
         Try
             If Role.ToLower.Equals("approvedoutbound") Then
                 Dim i As Integer
-                Dim query As String = "Update UserData Set OutboundCreatedDate = '" & Now & "' WHERE Userid = '" & Me.ID.ToString & "' AND OutboundCreatedDate IS NULL"
-                i = SqlHelper.ExecuteNonQuery(ConSettings.Ccnn, CommandType.Text, query)
+                Dim query As String = "Update UserData Set OutboundCreatedDate = '" & Now & "' WHERE Userid = (select userid from aspnet_users where username = @username) AND OutboundCreatedDate IS NULL"
+                i = SqlHelper.ExecuteNonQuery(ConSettings.Ccnn, CommandType.Text, query, New SqlParameter("@username", username))
             End If
 
             Roles.AddUserToRole(username, Role)
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -286,7 +288,7 @@ Partial Public Class Users
             Dim mu As MembershipUser = Membership.GetUser(ID)
             Dim u As UserData = (From q In db.UserDatas Where q.Userid = mu.ProviderUserKey).FirstOrDefault
 
-            Me.Username = u.Username
+            Me.Username = mu.UserName
             Me.Email = mu.Email
 
             Try
@@ -482,6 +484,7 @@ Partial Public Class Users
             End If
 
         Catch ex As Exception
+            Dim er As New Err("Create User Failure", ex.Message.ToString, Now, 1, ud.CompanyID, ud.Username)
             Return False
         End Try
     End Function
@@ -561,7 +564,7 @@ Partial Public Class Users
                     u.OutboundCreatedDate = Now
                 End If
 
-                u.Username = ud.Username
+                If ud.Username <> "" Then u.Username = ud.Username
 
                 If mu.UserName <> u.Username Then
                     Dim ut = (From uu In db.aspnet_Users Where uu.UserId = mu.ProviderUserKey).Select(Function(qu) qu).First
@@ -713,7 +716,7 @@ Partial Public Class Users
 
         Next
 
-        If nonAlphaIndex > numberOfNonAlphanumericCharacters Then
+        If nonAlphaIndex < numberOfNonAlphanumericCharacters Then
 
             Dim rand As System.Random = New System.Random()
             Dim j As Integer

@@ -60,6 +60,7 @@ Module general
         Try
             dt = SqlHelper.ExecuteDataset(ConSettings.Ccnn, "GetSetting", ID).Tables(0)
         Catch
+            Throw
         End Try
         Dim vValue, vValueParent
         Dim sReturn As String
@@ -84,6 +85,8 @@ Module general
             Catch
             End Try
             sReturn = vValue
+        Catch ex As Data.SqlClient.SqlException
+            Throw
         Catch
 
         End Try
@@ -95,6 +98,7 @@ Module general
         Try
             dt = SqlHelper.ExecuteDataset(ConSettings.Ccnn, "GetCompanyInfo", ID).Tables(0)
         Catch
+            Throw
         End Try
         Dim vValue, vValueParent
         Dim sReturn As String
@@ -119,6 +123,8 @@ Module general
             Catch
             End Try
             sReturn = vValue
+        Catch ex As Data.SqlClient.SqlException
+            Throw
         Catch
 
         End Try
@@ -130,7 +136,7 @@ Module general
         Appname = Appname & "_Log"
         Try
             Try
-                System.Diagnostics.EventLog.SourceExists(Appname)
+                If Not System.Diagnostics.EventLog.SourceExists(Appname) Then System.Diagnostics.EventLog.CreateEventSource(Appname, Appname & "_Log")
             Catch _err As Exception
                 System.Diagnostics.EventLog.CreateEventSource(Appname, Appname & "_Log")
             End Try

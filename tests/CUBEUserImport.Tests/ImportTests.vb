@@ -20,10 +20,12 @@ Public Class ImportTests
         Dim reference = Unique("io")
         Dim importID = AddImport(2, False, UserRow(reference))
         Dim outboundOnly = Unique("out")
-        Dim secondID = AddImport(2, False, UserRow(outboundOnly, inbound:=False))
+        Dim secondID = AddImport(2, False, UserRow(outboundOnly, inbound:=False, adUser:="false"))
         Dim import = Run(importID)
 
-        ' The same check actions the second import: it counts its own row, and a user without a fax is no failure.
+        ' The same check actions the second import: it counts its own row, an ADUser of false is a normal user,
+        ' and a user without a fax is no failure.
+        Assert.Equal(outboundOnly, CStr(UserByReference(outboundOnly)("Username")))
         Assert.Equal(1, CInt(Query(CubeCnn, "select SuccessfulRecords from UserImports where ID = @p0", secondID).Rows(0)(0)))
         Assert.Contains("Name" & outboundOnly & " Surname" & vbTab & vbTab & ":" & vbTab & vbTab & "<br>", ImportLog("Name" & outboundOnly))
 
@@ -61,14 +63,27 @@ Public Class ImportTests
         Dim mail = Query(CubeCnn, "select BodyText from ScheduledEmails where Subject = 'Fax to Email Invitation' and Receipients = @p0", reference & "@example.com").Rows(0)
         Assert.Contains("http://portal.cube.example/AcceptInvite.aspx?User=", CStr(mail(0)))
         Assert.Contains("Invitation sent", ImportLog("Name" & reference))
+
+        ' The link's cipher: decrypting gives the text back with query-string codes undone, and a failure is an error.
+        Dim cipher As New QSEncrypt
+        Dim key = New Emailer().encKey
+        Assert.Equal("a b&c", cipher.Decrypt(cipher.Encrypt("a%20b%26c", key), key))
+        Assert.Equal("a%20b%3F%2525", cipher.HTMLQueryStringCleaner("a b?%25", 1))
+        Assert.ThrowsAny(Of Exception)(Function() cipher.Decrypt("not a cipher", key))
+        Assert.ThrowsAny(Of Exception)(Function() cipher.Encrypt("a", "short"))
     End Sub
 
     <Fact>
     Public Sub AdUserRowCreatesAnNtAuthenticatedRightFaxUser()
         Dim reference = Unique("ad")
-        Dim import = Run(AddImport(2, False, UserRow(reference, adUser:="true")))
+        Dim unnamed = UserRow(Unique("ad"), adUser:="true")
+        unnamed("Username") = ""
+        Dim import = Run(AddImport(2, False, UserRow(reference, adUser:="true"), unnamed))
 
-        Assert.Equal(1, CInt(import("SuccessfulRecords")))
+        Assert.Equal(2, CInt(import("SuccessfulRecords")))
+        Dim byFax = UserByReference(unnamed("Reference"))
+        Assert.Equal(CStr(byFax("Fax")), CStr(byFax("Username")))
+        Assert.NotNull(Membership.GetUser(CStr(byFax("Fax"))))
         Dim user = UserByReference(reference)
         Assert.Equal(reference, CStr(user("Username")))
         Dim rf = Query(RightfaxCnn, "select * from users where userid = @p0", reference).Rows(0)
@@ -90,7 +105,7 @@ Public Class ImportTests
     End Sub
 
     <Fact>
-    Public Sub ExistingUsernameAndMissingCompanyAreLoggedNotCreated()
+    Public Sub FailingRowsAreLoggedNotCreatedAndMalformedImportsActioned()
         Dim first = Unique("dup")
         Run(AddImport(2, False, UserRow(first, inbound:=False)))
         Dim second = Unique("dup")
@@ -102,6 +117,22 @@ Public Class ImportTests
         import = Run(AddImport(999, False, UserRow(orphan)))
         Assert.Equal(0, CInt(import("SuccessfulRecords")))
         Assert.Equal(0, Query(CubeCnn, "select * from UserData where Reference = @p0", orphan).Rows.Count)
+
+        ' A company without its role: the role grant fails, so the user is reported failed and the error is kept.
+        Dim db As New DBDataContext(CubeCnn)
+        Dim company As New Company With {.Name = "No role", .ParentID = 1, .GroupCode = "ACME", .ServerID = 1, .DateCreated = Now, .DateUpdated = Now}
+        db.Companies.InsertOnSubmit(company)
+        db.SubmitChanges()
+        Dim roleless = Unique("norole")
+        import = Run(AddImport(company.ID, False, UserRow(roleless, inbound:=False)))
+        Assert.Contains("Name" & roleless & " Surname" & vbTab & vbTab & ":Failed to create user", ImportLog("Name" & roleless))
+        Assert.Equal(1, Query(CubeCnn, "select * from Errors where Username = @p0 and Details = 'Create User Failure'", roleless).Rows.Count)
+
+        Dim malformed = CInt(Query(CubeCnn, "insert into UserImports (Username, CompanyID, FileName, UsersXMLString, UserRecords, DateOfUpload, PortedCSV) " &
+                                            "values ('uploader', 2, 'bad.csv', '<NewDataSet><Users>', 1, @p0, @p1)" & vbLf & vbLf & "select convert(int, scope_identity()) as ID", Today, False).Rows(0)(0))
+        import = Run(malformed)
+        Assert.False(IsDBNull(import("DateActioned")))
+        Assert.Equal(0, CInt(import("SuccessfulRecords")))
     End Sub
 
     <Fact>

@@ -37,6 +37,25 @@ Public Class StandInTests
     End Sub
 
     <Fact>
+    Public Sub UnreachableDatabaseIsAnErrorNotAnEmptyValue()
+        Dim settings = Global.CUBEUserImport.My.MySettings.Default
+        Try
+            settings("CubeCnn") = "Data Source=127.0.0.1,1;Initial Catalog=CUBE;User ID=sa;Password=cube;Connect Timeout=2"
+            ConSettings.GetConnectionValues()
+            Assert.ThrowsAny(Of SqlException)(Function() general.GetCompanySettingInfo(2, "From_Email_Address"))
+            Assert.ThrowsAny(Of SqlException)(Function() general.GetCompanyInfo(2, "url"))
+            ' The service's check returns, so its timer tick goes on, and the failure is in the event log.
+            Dim service As New CUBEUserImport
+            service.CheckForImports()
+            Dim eventLog = Environment.GetEnvironmentVariable("MONO_EVENTLOG_TYPE").Substring("local:".Length)
+            Assert.Contains(IO.Directory.GetFiles(eventLog, "*.log", IO.SearchOption.AllDirectories), Function(f) IO.File.ReadAllText(f).Contains(" Global "))
+        Finally
+            settings("CubeCnn") = CubeCnn
+            ConSettings.GetConnectionValues()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub GlobalSettingsAreLoaded()
         Assert.Equal(1, ConSettings.ServiceTimerInterval)
         Assert.Equal("RightFax", ConSettings.RightDatabaseName)
