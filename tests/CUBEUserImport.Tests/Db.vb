@@ -61,6 +61,12 @@ Module Db
         Return If(dt.Rows.Count = 0, "", CStr(dt.Rows(0)(0)))
     End Function
 
+    ''' <summary>The entry files of Mono's local event log (MONO_EVENTLOG_TYPE=local:folder).</summary>
+    Public Function EventLogFiles() As String()
+        Dim folder = Environment.GetEnvironmentVariable("MONO_EVENTLOG_TYPE").Substring("local:".Length)
+        Return IO.Directory.GetFiles(folder, "*.log", IO.SearchOption.AllDirectories)
+    End Function
+
     ''' <summary>A membership user with password Pass1234 and its saved UserData row.</summary>
     Public Function SavedUser(ByVal companyID As Long, ByVal fax As String) As UserData
         ConSettings.GetConnectionValues()

@@ -154,7 +154,6 @@ Public Class ImportTests
         service.WaitForExit(10000)
 
         Assert.False(IsDBNull(actioned))
-        Dim eventLog = Environment.GetEnvironmentVariable("MONO_EVENTLOG_TYPE").Substring("local:".Length)
-        Assert.Contains(IO.Directory.GetFiles(eventLog, "*.log", IO.SearchOption.AllDirectories), Function(f) IO.File.ReadAllText(f).Contains("  started"))
+        Assert.Contains(EventLogFiles(), Function(f) IO.File.ReadAllText(f).Contains("  started"))
     End Sub
 End Class

@@ -47,8 +47,7 @@ Public Class StandInTests
             ' The service's check returns, so its timer tick goes on, and the failure is in the event log.
             Dim service As New CUBEUserImport
             service.CheckForImports()
-            Dim eventLog = Environment.GetEnvironmentVariable("MONO_EVENTLOG_TYPE").Substring("local:".Length)
-            Assert.Contains(IO.Directory.GetFiles(eventLog, "*.log", IO.SearchOption.AllDirectories), Function(f) IO.File.ReadAllText(f).Contains(" Global "))
+            Assert.Contains(EventLogFiles(), Function(f) IO.File.ReadAllText(f).Contains(" Global "))
         Finally
             settings("CubeCnn") = CubeCnn
             ConSettings.GetConnectionValues()
