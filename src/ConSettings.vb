@@ -70,7 +70,7 @@ Public Class ConSettings
 
             ' Only the first row the query returns is used. If the table is empty, First() throws
             ' and the catch below takes over.
-            Global_settings = db.Settings_Globals.Select(Function(q) q).First()
+            Global_settings = db.Settings_Globals.First()
 
             ApplicationDBName = Global_settings.ApplicationDBName
             BaseUrl = Global_settings.BaseURL

@@ -35,9 +35,8 @@ Partial Public Class Users
     Public Sub AddToRole(ByVal Role As String)
         Try
             If Role.ToLower.Equals("approvedoutbound") Then
-                Dim i As Integer
                 Dim query As String = "Update UserData Set OutboundCreatedDate = '" & Now & "' WHERE Userid = '" & Me.ID.ToString & "' AND OutboundCreatedDate IS NULL"
-                i = SqlHelper.ExecuteNonQuery(ConSettings.Ccnn, CommandType.Text, query)
+                SqlHelper.ExecuteNonQuery(ConSettings.Ccnn, CommandType.Text, query)
             End If
             Roles.AddUserToRole(Me.Username, Role)
 
@@ -50,9 +49,8 @@ Partial Public Class Users
     Public Sub AddToRole(ByVal Role As String, ByVal username As String)
         Try
             If Role.ToLower.Equals("approvedoutbound") Then
-                Dim i As Integer
                 Dim query As String = "Update UserData Set OutboundCreatedDate = '" & Now & "' WHERE Userid = (select userid from aspnet_users where username = @username) AND OutboundCreatedDate IS NULL"
-                i = SqlHelper.ExecuteNonQuery(ConSettings.Ccnn, CommandType.Text, query, New SqlParameter("@username", username))
+                SqlHelper.ExecuteNonQuery(ConSettings.Ccnn, CommandType.Text, query, New SqlParameter("@username", username))
             End If
 
             Roles.AddUserToRole(username, Role)
@@ -212,8 +210,8 @@ Partial Public Class Users
                     Me.IsLocked = mu.IsLockedOut
 
                     Try
-                        Me.Company = ((From c In dc.Companies Where c.ID = CInt(u.CompanyID)).Select(Function(q) q)).First
-                        Me.Format = ((From f In dc.Formats Where f.ID = CInt(u.FormatID)).Select(Function(q) q)).First
+                        Me.Company = (From c In dc.Companies Where c.ID = CInt(u.CompanyID)).First
+                        Me.Format = (From f In dc.Formats Where f.ID = CInt(u.FormatID)).First
                     Catch
 
                     End Try
@@ -271,8 +269,8 @@ Partial Public Class Users
             Me.IsLocked = mu.IsLockedOut
 
             Try
-                Me.Company = ((From c In db.Companies Where c.ID = CInt(u.CompanyID)).Select(Function(q) q)).First
-                Me.Format = ((From f In db.Formats Where f.ID = CInt(u.FormatID)).Select(Function(q) q)).First
+                Me.Company = (From c In db.Companies Where c.ID = CInt(u.CompanyID)).First
+                Me.Format = (From f In db.Formats Where f.ID = CInt(u.FormatID)).First
             Catch
 
             End Try
@@ -323,8 +321,8 @@ Partial Public Class Users
                 Me.Password = mu.GetPassword
 
                 Try
-                    Me.Company = ((From c In db.Companies Where c.ID = CInt(u.CompanyID)).Select(Function(q) q)).First
-                    Me.Format = ((From f In db.Formats Where f.ID = CInt(u.FormatID)).Select(Function(q) q)).First
+                    Me.Company = (From c In db.Companies Where c.ID = CInt(u.CompanyID)).First
+                    Me.Format = (From f In db.Formats Where f.ID = CInt(u.FormatID)).First
                 Catch
 
                 End Try
@@ -347,7 +345,7 @@ Partial Public Class Users
         Dim sno As New ProvisionsWorkFlow
         Try
             If ud.Company Is Nothing Then
-                ud.Company = ((From c In db.Companies Where c.ID = ud.CompanyID).Select(Function(q) q)).First
+                ud.Company = (From c In db.Companies Where c.ID = ud.CompanyID).First
             End If
             If ud.Username IsNot Nothing Then
                 Dim mu As MembershipUser
@@ -387,22 +385,22 @@ Partial Public Class Users
                     Return False
                 End If
 
-                u.CompanyID = (ud.CompanyID)
-                u.Firstname = (ud.FirstName)
-                u.Surname = (ud.Surname)
+                u.CompanyID = ud.CompanyID
+                u.Firstname = ud.FirstName
+                u.Surname = ud.Surname
                 u.Userid = mu.ProviderUserKey
-                u.NotificationEmail = (ud.Email)
-                u.CreatedBy = (ud.CreatedBy)
-                u.UpdatedBy = (ud.UpdatedBy)
-                u.DateUpdated = (Now)
-                u.Deleted = (False)
-                u.CompanyTypeID = (ud.CompanyTypeID)
+                u.NotificationEmail = ud.Email
+                u.CreatedBy = ud.CreatedBy
+                u.UpdatedBy = ud.UpdatedBy
+                u.DateUpdated = Now
+                u.Deleted = False
+                u.CompanyTypeID = ud.CompanyTypeID
                 u.SendLoginDetails = If(ud.Company.RequestConfirmation Is Nothing, False, True)
                 u.Deleted = False
-                u.FormatID = (ud.FormatID)
-                u.Promotions = (ud.Promotions)
-                u.SendLoginDetails = (ud.SendLoginDetails)
-                u.Reference = (ud.Reference)
+                u.FormatID = ud.FormatID
+                u.Promotions = ud.Promotions
+                u.SendLoginDetails = ud.SendLoginDetails
+                u.Reference = ud.Reference
                 u.Credit_Limit = 0
                 u.Credit_Level = 0
                 u.Credit_Balance = 0
@@ -428,7 +426,7 @@ Partial Public Class Users
                 End If
 
                 If mu.UserName <> u.Username Then
-                    Dim ut = (From uu In db.aspnet_Users Where uu.UserId = mu.ProviderUserKey).Select(Function(qu) qu).First
+                    Dim ut = (From uu In db.aspnet_Users Where uu.UserId = mu.ProviderUserKey).First
                     ut.UserName = u.Username
                     ut.LoweredUserName = u.Username.ToLower
                     db.SubmitChanges()
@@ -495,7 +493,7 @@ Partial Public Class Users
         Dim sno As New ProvisionsWorkFlow
         Try
             If ud.Company Is Nothing Then
-                ud.Company = ((From c In db.Companies Where c.ID = ud.CompanyID).Select(Function(q) q)).First
+                ud.Company = (From c In db.Companies Where c.ID = ud.CompanyID).First
             End If
             If ud.Username IsNot Nothing Then
                 Dim mu As MembershipUser
@@ -535,24 +533,24 @@ Partial Public Class Users
                     Return False
                 End If
 
-                u.CompanyID = (ud.CompanyID)
-                u.Firstname = (ud.FirstName)
-                u.Surname = (ud.Surname)
+                u.CompanyID = ud.CompanyID
+                u.Firstname = ud.FirstName
+                u.Surname = ud.Surname
                 u.Userid = mu.ProviderUserKey
-                u.NotificationEmail = (ud.Email)
-                u.CreatedBy = (ud.CreatedBy)
-                u.UpdatedBy = (ud.UpdatedBy)
-                u.DateUpdated = (Now)
-                u.Deleted = (False)
-                u.CompanyTypeID = (ud.CompanyTypeID)
+                u.NotificationEmail = ud.Email
+                u.CreatedBy = ud.CreatedBy
+                u.UpdatedBy = ud.UpdatedBy
+                u.DateUpdated = Now
+                u.Deleted = False
+                u.CompanyTypeID = ud.CompanyTypeID
                 u.SendLoginDetails = If(ud.Company.RequestConfirmation Is Nothing, False, True)
 
 
                 u.Deleted = False
-                u.FormatID = (ud.FormatID)
-                u.Promotions = (ud.Promotions)
-                u.SendLoginDetails = (ud.SendLoginDetails)
-                u.Reference = (ud.Reference)
+                u.FormatID = ud.FormatID
+                u.Promotions = ud.Promotions
+                u.SendLoginDetails = ud.SendLoginDetails
+                u.Reference = ud.Reference
 
                 If roles.Contains("Inbound") Then
                     u.NumberBank = na.NumberBankID
@@ -567,7 +565,7 @@ Partial Public Class Users
                 If ud.Username <> "" Then u.Username = ud.Username
 
                 If mu.UserName <> u.Username Then
-                    Dim ut = (From uu In db.aspnet_Users Where uu.UserId = mu.ProviderUserKey).Select(Function(qu) qu).First
+                    Dim ut = (From uu In db.aspnet_Users Where uu.UserId = mu.ProviderUserKey).First
                     ut.UserName = u.Username
                     ut.LoweredUserName = u.Username.ToLower
                     db.SubmitChanges()
@@ -594,7 +592,7 @@ Partial Public Class Users
         Dim user As RFCOMAPILib.User
         Dim membership As MembershipUser = System.Web.Security.Membership.GetUser(ud.Userid)
         If ud.Company Is Nothing Then
-            ud.Company = ((From c In db.Companies Where c.ID = ud.CompanyID).Select(Function(q) q)).First
+            ud.Company = (From c In db.Companies Where c.ID = ud.CompanyID).First
         End If
         Try
             Try
@@ -617,7 +615,7 @@ Partial Public Class Users
                 Dim y As String = ""
                 Try
                     If ud.Fax = "" Then
-                        y = CLng("9999999")
+                        y = "9999999"
                     Else
                         y = GetTelkomNumber(CLng(ud.Fax), ud.NumberBank)
                     End If
@@ -625,7 +623,7 @@ Partial Public Class Users
 
                 End Try
 
-                user.DIDNumber = If(ud.Fax = "", CStr(CLng("9999999")), GetTelkomNumber(CLng(ud.Fax), ud.NumberBank))
+                user.DIDNumber = If(ud.Fax = "", "9999999", GetTelkomNumber(CLng(ud.Fax), ud.NumberBank))
                 Try
                     user.DIDNumber = CInt(y)
                 Catch ex As Exception
@@ -745,7 +743,7 @@ Partial Public Class Users
             Dim user As RFCOMAPILib.User
             Dim membership As MembershipUser = System.Web.Security.Membership.GetUser(ud.Userid)
             If ud.Company Is Nothing Then
-                ud.Company = ((From c In db.Companies Where c.ID = ud.CompanyID).Select(Function(q) q)).First
+                ud.Company = (From c In db.Companies Where c.ID = ud.CompanyID).First
             End If
             Try
                 Try
@@ -759,7 +757,7 @@ Partial Public Class Users
                     user.PersonalFaxNumber = ud.Fax
                     user.EmailAddress = membership.Email
                     user.Password = membership.GetPassword
-                    user.DIDNumber = If(ud.Fax = "", CStr(CLng("9999999")), GetTelkomNumber(CLng(ud.Fax), ud.NumberBank))
+                    user.DIDNumber = If(ud.Fax = "", "9999999", GetTelkomNumber(CLng(ud.Fax), ud.NumberBank))
                     Dim y As String
                     If route <> 5 Then
                         user.RouteInfo = membership.Email
@@ -813,7 +811,7 @@ Partial Public Class Users
     End Function
     Public Function GetTelkomNumber(ByVal FaxNo As Long, ByVal NumberBankID As String) As String
         Try
-            Dim conv As Conversion = (From c As Conversion In db.Conversions Where c.StartNumber <= FaxNo And c.EndNumber >= FaxNo And c.NumberBank = CInt(NumberBankID)).Select(Function(q) q).FirstOrDefault
+            Dim conv As Conversion = (From c As Conversion In db.Conversions Where c.StartNumber <= FaxNo And c.EndNumber >= FaxNo And c.NumberBank = CInt(NumberBankID)).FirstOrDefault
             Return (conv.Code.ToString & Right(FaxNo.ToString, conv.NumberOfDigits))
         Catch ex As Exception
             Return FaxNo
@@ -845,7 +843,7 @@ Partial Public Class Users
     Public Function FaxServer(ByVal ServerID As Integer) As RFCOMAPILib.FaxServer
         Dim fs As RFCOMAPILib.FaxServer = New RFCOMAPILib.FaxServerClass
         Dim admin As DBDataContext = New DBDataContext(My.Settings.CubeCnn)
-        Dim alternateservers As AlternateServer() = (From s As AlternateServer In admin.AlternateServers Where s.ServerID = ServerID And s.ServerType.IsAlternate = True).Select(Function(q) q).OrderBy(Function(q) q.Priority).ToArray
+        Dim alternateservers As AlternateServer() = (From s As AlternateServer In admin.AlternateServers Where s.ServerID = ServerID And s.ServerType.IsAlternate = True).OrderBy(Function(q) q.Priority).ToArray
         For Each altserver In alternateservers
             Try
                 fs.ServerName = altserver.IPAddress
