@@ -78,9 +78,8 @@ Public Class ADHelper
     End Function
 
     Public Function ExtractUserName(ByVal path As String) As String
-        Dim A As String = path
         Dim result() As String
-        result = A.Split({"\"c})
+        result = path.Split({"\"c})
         Return result(result.Length - 1)
     End Function
 
@@ -147,10 +146,10 @@ Public Class ADHelper
             Dim userEntry As New DirectoryEntry(results.Path)
             userEntry.Username = adusername
             userEntry.Password = adpassword
-            ' The existing flags are kept and only 0x2 (disabled) is added, so repeating the call
+            ' The existing flags are kept and only the disabled flag is added, so repeating the call
             ' changes nothing. For example, 512 becomes 514.
             Dim userFlags As Integer = userEntry.Properties("userAccountControl").Value 'Disable account 
-            userEntry.Properties("userAccountControl").Value = userFlags Or &H2
+            userEntry.Properties("userAccountControl").Value = userFlags Or ADAccountOptions.UF_ACCOUNTDISABLE
             userEntry.Properties("msExchHideFromAddressLists").Value = "TRUE" 'Hide from Exchange Address Lists
             userEntry.CommitChanges()
             userEntry.Close()
@@ -182,7 +181,6 @@ Public Class ADHelper
                     FixGroup(userLogin, userEntry.Properties("homePhone").Value)
                     userEntry.CommitChanges()
                     userEntry.Close()
-                    Dim temp As String = ""
 
 
                 Catch ex As Exception
@@ -230,10 +228,10 @@ Public Class ADHelper
             Dim propCount As Integer = result.Properties("memberOf").Count
 
             Dim dn As String
-            Dim equalsIndex, commaIndex As String
+            Dim equalsIndex, commaIndex As Integer
 
             For propCounter As Integer = 0 To propCount - 1
-                dn = CType(result.Properties("memberOf")(propCounter), String)
+                dn = result.Properties("memberOf")(propCounter)
                 equalsIndex = dn.IndexOf("=", 1)
                 commaIndex = dn.IndexOf(",", 1)
                 ' A single DN without "=" makes the whole result Nothing, not a partial
@@ -261,7 +259,7 @@ Public Class ADHelper
     ''' This tests only the disable bit: 514 (0x202) is inactive and 512 (0x200) is active.
     ''' </summary>
     Public Function IsAccountActive(userAccountControl As Integer) As Boolean
-        Dim userFilter As Integer = Convert.ToInt32(ADAccountOptions.UF_ACCOUNTDISABLE)
+        Dim userFilter As Integer = ADAccountOptions.UF_ACCOUNTDISABLE
         Dim temp As Integer = userAccountControl And userFilter
         If temp > 0 Then
             Return False
@@ -410,11 +408,6 @@ Public Class ADHelper
                         grp.ID = groupcode & "IN"
                         grp.Save()
 
-                        Try
-                        Catch ex As Exception
-
-                        End Try
-
                     Catch ex As Exception
                     End Try
 
@@ -479,7 +472,6 @@ Public Class ADHelper
                     userEntry.Password = adpassword
                     output = userEntry.Properties(sprop).Value
                     userEntry.Close()
-                    Dim temp As String = ""
 
                 Catch ex As Exception
 
@@ -520,7 +512,6 @@ Public Class ADHelper
                     System.Runtime.InteropServices.Marshal.FreeHGlobal(pSid)
 
                     userEntry.Close()
-                    Dim temp As String = ""
 
                 Catch ex As Exception
 
@@ -559,7 +550,6 @@ Public Class ADHelper
                     SetADProperty(userEntry, "facsimileTelephoneNumber", userFax)
                     userEntry.CommitChanges()
                     userEntry.Close()
-                    Dim temp As String = ""
 
                 Catch ex As Exception
                     Throw
