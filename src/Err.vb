@@ -8,16 +8,16 @@ Public Class Err
 
             System.Diagnostics.EventLog.WriteEntry("CubeUserImport", Message.ToString, EventLogEntryType.Error)
 
-            Dim error1 As New Global.CUBEUserImport.Error
+            Dim errorRecord As New Global.CUBEUserImport.Error
 
-            error1.Details = Details
-            error1.Message = Message
-            error1.ErrorDate = ErrorDate
+            errorRecord.Details = Details
+            errorRecord.Message = Message
+            errorRecord.ErrorDate = ErrorDate
 
-            If Not CompanyID = 0 Then error1.CompanyID = CompanyID
-            If Not Username = "0" Then error1.Username = Username
+            If Not CompanyID = 0 Then errorRecord.CompanyID = CompanyID
+            If Not Username = "0" Then errorRecord.Username = Username
 
-            sm.Errors.InsertOnSubmit(error1)
+            sm.Errors.InsertOnSubmit(errorRecord)
             sm.SubmitChanges()
         Catch
         End Try

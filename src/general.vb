@@ -34,15 +34,15 @@ Module general
     <System.Runtime.CompilerServices.Extension()>
     Public Function ToDataTable(Of T)(ByVal collection As IEnumerable(Of T)) As DataTable
         Dim dt As New DataTable()
-        Dim t__1 As Type = GetType(T)
-        Dim pia As PropertyInfo() = t__1.GetProperties()
+        Dim itemType As Type = GetType(T)
+        Dim pia As PropertyInfo() = itemType.GetProperties()
 
-        '//Inspect the properties and create the columns in the DataTable
+        'Inspect the properties and create the columns in the DataTable
         For Each pi As PropertyInfo In pia
             dt.Columns.Add(pi.Name)
         Next
 
-        '//Populate the data table
+        'Populate the data table
         For Each item As T In collection
             Dim dr As DataRow = dt.NewRow()
             dr.BeginEdit()
