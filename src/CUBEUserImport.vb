@@ -164,7 +164,6 @@ Partial Public Class CUBEUserImport
                                 If Port = True Then
 
                                     For Each urow In ds.Tables(0).Rows
-                                        Dim msg = String.Empty
                                         userid = String.Empty
                                         Try
                                             userid = AddGeographicUserByImport(urow("Reference").ToString(), urow("Name").ToString(), urow("Surname").ToString(), urow("Phone").ToString(), urow("Email").ToString(), _
@@ -199,7 +198,6 @@ Partial Public Class CUBEUserImport
                                 Else
 
                                     For Each urow In ds.Tables(0).Rows
-                                        Dim msg = String.Empty
                                         userid = String.Empty
                                         Try
                                             Try
@@ -268,9 +266,6 @@ Partial Public Class CUBEUserImport
                     'Send IT Mail
 
                     Dim se As New ScheduledEmail
-
-                    Dim dateNow As DateTime = Now
-                    Dim tomorrow As DateTime = dateNow.AddDays(1)
 
                     se.BodyText = TagReplace(st.Template, sb.ToString)
 
